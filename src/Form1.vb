@@ -84,6 +84,11 @@ Public Class Form1
         SaveFileDialog1.Filter = "VCD Files (*.dat)|*.dat|All Files (*.*)|*.*"
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ofname = SaveFileDialog1.FileName()
+            ' The delete below would lose the file the part is cut from, before ffmpeg reads it.
+            If String.Compare(ofname, ifname, True) = 0 Then
+                MsgBox("The video cannot be saved over the file it is cut from", MsgBoxStyle.Information, "VCD Cutter")
+                Exit Sub
+            End If
             ' ffmpeg asks before overwriting an existing file, and in a hidden window that
             ' question would never be answered.
             IO.File.Delete(ofname)

@@ -48,7 +48,7 @@ Public Class ProgramTests
                                For Each d In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso Not seen.Contains(f)).ToList()
                                    seen.Add(d)
                                    titles.Add(d.Text)
-                                   If queue.Count > 0 Then queue.Dequeue()(d) Else d.Close()
+                                   If queue.Count > 0 Then d.BeginInvoke(queue.Dequeue(), d) Else d.Close()
                                Next
                            End Sub
         t.Start()
@@ -179,7 +179,7 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub SaveWritesTheMarkedPartAsVcd()
+    Public Sub SaveWritesTheMarkedPartAsVcdButNotOverItsInput()
         ' Form1 runs ffmpeg.exe from the folder of the program that runs it: here the test host.
         Dim ffmpeg = Path.Combine(Application.StartupPath, "ffmpeg.exe")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ffmpeg.exe"), ffmpeg, True)
@@ -191,6 +191,11 @@ Public Class ProgramTests
                 Sub()
                     form = Opened()
                     Mark(form, 2, 5)
+                    Using Answer(FileName(input), Sub(overwrite) overwrite.DialogResult = DialogResult.OK)
+                        form.Button4.PerformClick()
+                    End Using
+                    Assert.True(File.Exists(input))
+                    Assert.Equal("VCD Cutter", titles.Last())
                     Using Answer(FileName(output))
                         form.Button4.PerformClick()
                     End Using
