@@ -143,6 +143,11 @@ Public Class Form1
         wmp.CurrentPosition = startp
         wmp.Play()
         Button4.Focus()
+        ' Play starts playback asynchronously: the loop below runs once the player reports playing.
+        Do Until wmp.PlayState = MediaPlayer.MPPlayStateConstants.mpPlaying
+            Application.DoEvents()
+            System.Threading.Thread.Sleep(50)
+        Loop
         ' Stops at the end mark, or earlier if the user pauses or stops playback.
         Do While wmp.CurrentPosition < endp And wmp.PlayState = MediaPlayer.MPPlayStateConstants.mpPlaying
             Application.DoEvents()
