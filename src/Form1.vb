@@ -28,22 +28,22 @@ Public Class Form1
         Dim xs As Double = startp
         Dim xe As Double = endp - startp
         Dim sh As String
-        ' Taking the text before "." drops the fraction. 3725.4 s gives 1, 2 and 5, shown as
-        ' "1:2:5" with no zero padding.
-        sh = Convert.ToString(xs / 3600) : Dim sh2() = sh.Split(".") : sh = sh2(0)
+        ' Written with InvariantCulture, so taking the text before "." drops the fraction. 3725.4 s
+        ' gives 1, 2 and 5, shown as "1:2:5" with no zero padding.
+        sh = Convert.ToString(xs / 3600, Globalization.CultureInfo.InvariantCulture) : Dim sh2() = sh.Split(".") : sh = sh2(0)
         Dim sm As String
-        sm = Convert.ToString((xs Mod 3600) / 60) : Dim sm2() = sm.Split(".") : sm = sm2(0)
+        sm = Convert.ToString((xs Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim sm2() = sm.Split(".") : sm = sm2(0)
         Dim ss As String
-        ss = Convert.ToString(xs Mod 60) : Dim ss2() = ss.Split(".") : ss = ss2(0)
+        ss = Convert.ToString(xs Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim ss2() = ss.Split(".") : ss = ss2(0)
         Label1.Text = sh & ":" & sm & ":" & ss
         ' The duration label waits until an end mark exists past the new start.
         If xe <= 0 Then Exit Sub
         Dim eh As String
-        eh = Convert.ToString(xe / 3600) : Dim eh2() = eh.Split(".") : eh = eh2(0)
+        eh = Convert.ToString(xe / 3600, Globalization.CultureInfo.InvariantCulture) : Dim eh2() = eh.Split(".") : eh = eh2(0)
         Dim em As String
-        em = Convert.ToString((xe Mod 3600) / 60) : Dim em2() = em.Split(".") : em = em2(0)
+        em = Convert.ToString((xe Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim em2() = em.Split(".") : em = em2(0)
         Dim es As String
-        es = Convert.ToString(xe Mod 60) : Dim es2() = es.Split(".") : es = es2(0)
+        es = Convert.ToString(xe Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim es2() = es.Split(".") : es = es2(0)
         Label3.Text = eh & ":" & em & ":" & es
     End Sub
 
@@ -58,19 +58,19 @@ Public Class Form1
             Exit Sub
         End If
         Dim sh As String
-        sh = Convert.ToString(xs / 3600) : Dim sh2() = sh.Split(".") : sh = sh2(0)
+        sh = Convert.ToString(xs / 3600, Globalization.CultureInfo.InvariantCulture) : Dim sh2() = sh.Split(".") : sh = sh2(0)
         Dim sm As String
-        sm = Convert.ToString((xs Mod 3600) / 60) : Dim sm2() = sm.Split(".") : sm = sm2(0)
+        sm = Convert.ToString((xs Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim sm2() = sm.Split(".") : sm = sm2(0)
         Dim ss As String
-        ss = Convert.ToString(xs Mod 60) : Dim ss2() = ss.Split(".") : ss = ss2(0)
+        ss = Convert.ToString(xs Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim ss2() = ss.Split(".") : ss = ss2(0)
         Label2.Text = sh & ":" & sm & ":" & ss
 
         Dim eh As String
-        eh = Convert.ToString(xe / 3600) : Dim eh2() = eh.Split(".") : eh = eh2(0)
+        eh = Convert.ToString(xe / 3600, Globalization.CultureInfo.InvariantCulture) : Dim eh2() = eh.Split(".") : eh = eh2(0)
         Dim em As String
-        em = Convert.ToString((xe Mod 3600) / 60) : Dim em2() = em.Split(".") : em = em2(0)
+        em = Convert.ToString((xe Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim em2() = em.Split(".") : em = em2(0)
         Dim es As String
-        es = Convert.ToString(xe Mod 60) : Dim es2() = es.Split(".") : es = es2(0)
+        es = Convert.ToString(xe Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim es2() = es.Split(".") : es = es2(0)
         Label3.Text = eh & ":" & em & ":" & es
     End Sub
 
