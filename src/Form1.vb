@@ -13,7 +13,7 @@ Public Class Form1
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         OpenFileDialog1.Filter = "VCD Files (*.dat)|*.dat|All Files (*.*)|*.*"
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            wmp.FileName = OpenFileDialog1.FileName()
+            wmp.FileName = OpenFileDialog1.FileName
             ifname = OpenFileDialog1.FileName
             Label1.Text = "hh:mm:ss"
             Label2.Text = "hh:mm:ss"
@@ -83,7 +83,7 @@ Public Class Form1
         End If
         SaveFileDialog1.Filter = "VCD Files (*.dat)|*.dat|All Files (*.*)|*.*"
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ofname = SaveFileDialog1.FileName()
+            ofname = SaveFileDialog1.FileName
             ' The delete below would lose the file the part is cut from, before ffmpeg reads it.
             If String.Compare(ofname, ifname, True) = 0 Then
                 MsgBox("The video cannot be saved over the file it is cut from", MsgBoxStyle.Information, "VCD Cutter")
@@ -188,8 +188,7 @@ Public Class Form1
         ' The base call runs first so the standard system menu commands keep working.
         MyBase.WndProc(m)
         If m.Msg = WM_SYSCOMMAND Then
-            Dim Selection As IntPtr = m.WParam
-            Select Case Selection.ToInt32
+            Select Case m.WParam.ToInt32
                 Case 1000
                     Form2.ShowDialog()
             End Select
