@@ -176,12 +176,12 @@ Public Class Form1
     Private Const MF_REMOVE = &H1000&
     Private Const WM_SYSCOMMAND As Integer = &H112
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim mif As Integer
-        mif = GetSystemMenu(Me.Handle.ToInt32, False)
-        RemoveMenu(mif, 6, MF_REMOVE)
+        Dim hMenu As Integer
+        hMenu = GetSystemMenu(Me.Handle.ToInt32, False)
+        RemoveMenu(hMenu, 6, MF_REMOVE)
         ' &H800 is MF_SEPARATOR. Id 1000 is the About item that WndProc handles.
-        AppendMenu(mif, &H800, 1001, 0)
-        AppendMenu(mif, 0, 1000, "About...")
+        AppendMenu(hMenu, &H800, 1001, 0)
+        AppendMenu(hMenu, 0, 1000, "About...")
         WebBrowser1.Navigate("http://www.videotools.example/info.php?n=video-tool")
     End Sub
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
