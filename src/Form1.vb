@@ -25,16 +25,15 @@ Public Class Form1
         ' Marks are ignored while no file is open.
         If wmp.PlayState = MediaPlayer.MPPlayStateConstants.mpClosed Then Exit Sub
         startp = wmp.CurrentPosition
-        Dim xs As Double = startp
         Dim xe As Double = endp - startp
         Dim sh As String
         ' Written with InvariantCulture, so taking the text before "." drops the fraction. 3725.4 s
         ' gives 1, 2 and 5, shown as "1:2:5" with no zero padding.
-        sh = Convert.ToString(xs / 3600, Globalization.CultureInfo.InvariantCulture) : Dim sh2() = sh.Split(".") : sh = sh2(0)
+        sh = Convert.ToString(startp / 3600, Globalization.CultureInfo.InvariantCulture) : Dim sh2() = sh.Split(".") : sh = sh2(0)
         Dim sm As String
-        sm = Convert.ToString((xs Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim sm2() = sm.Split(".") : sm = sm2(0)
+        sm = Convert.ToString((startp Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim sm2() = sm.Split(".") : sm = sm2(0)
         Dim ss As String
-        ss = Convert.ToString(xs Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim ss2() = ss.Split(".") : ss = ss2(0)
+        ss = Convert.ToString(startp Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim ss2() = ss.Split(".") : ss = ss2(0)
         Label1.Text = sh & ":" & sm & ":" & ss
         ' The duration label waits until an end mark exists past the new start.
         If xe <= 0 Then Exit Sub
@@ -51,18 +50,17 @@ Public Class Form1
         If wmp.PlayState = MediaPlayer.MPPlayStateConstants.mpClosed Then Exit Sub
         ' endp is stored even when rejected below, so Play and Save check the order again.
         endp = wmp.CurrentPosition
-        Dim xs As Double = endp
         Dim xe As Double = endp - startp
         If xe <= 0 Then
             MsgBox("End time cannot be less than start time", MsgBoxStyle.Information, "VCD Cutter")
             Exit Sub
         End If
         Dim sh As String
-        sh = Convert.ToString(xs / 3600, Globalization.CultureInfo.InvariantCulture) : Dim sh2() = sh.Split(".") : sh = sh2(0)
+        sh = Convert.ToString(endp / 3600, Globalization.CultureInfo.InvariantCulture) : Dim sh2() = sh.Split(".") : sh = sh2(0)
         Dim sm As String
-        sm = Convert.ToString((xs Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim sm2() = sm.Split(".") : sm = sm2(0)
+        sm = Convert.ToString((endp Mod 3600) / 60, Globalization.CultureInfo.InvariantCulture) : Dim sm2() = sm.Split(".") : sm = sm2(0)
         Dim ss As String
-        ss = Convert.ToString(xs Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim ss2() = ss.Split(".") : ss = ss2(0)
+        ss = Convert.ToString(endp Mod 60, Globalization.CultureInfo.InvariantCulture) : Dim ss2() = ss.Split(".") : ss = ss2(0)
         Label2.Text = sh & ":" & sm & ":" & ss
 
         Dim eh As String
